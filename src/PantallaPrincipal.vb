@@ -266,7 +266,6 @@ Public Class PantallaPrincipal
     ''' </summary>
     Private Sub accionesIniciales(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
-        Dim addr As Integer = 0
         Dim file As System.IO.FileInfo
         Dim fic As System.IO.FileStream
 
@@ -360,26 +359,7 @@ Public Class PantallaPrincipal
         ' title
         Me.Text = Me.Text & " - " & getString(4, 8)
 
-        ' The acre grid in the save is 6 by 6 bytes starting at 49968. Only the inner 4 by 4 is
-        ' drawn, hence the +1 on both axes: acre (0, 0) reads byte 49968 + 7.
-        For acreY As Integer = 0 To 3
-            For acreX As Integer = 0 To 3
-                ' The byte chosen from the grid indexes Acres, which picks the background template
-                ' for that acre.
-                Dim currAcre As String = Acres(TheSave(49968 + (acreY + 1) * 6 + (acreX + 1)))
-                For blockY As Integer = 0 To 15
-                    For blockX As Integer = 0 To 15
-                        ' Tiles are stored acre by acre, 256 tiles of 2 bytes each, acres in row
-                        ' order. Acre (1, 0) therefore starts at 50004 + 512 = 50516, and tile (x,
-                        ' y) inside an acre is at acreStart + (y * 16 + x) * 2.
-                        mapaPunteros(acreX * 16 + blockX, acreY * 16 + blockY).address = 50004 + (addr * 2)
-                        ' The template is read in row order, 16 characters per tile row.
-                        mapaPunteros(acreX * 16 + blockX, acreY * 16 + blockY).background = currAcre((blockY * 16) + blockX)
-                        addr = addr + 1
-                    Next
-                Next
-            Next
-        Next
+        cargarPunteros()
 
         ' These counters only record how many tiles each rule below rewrote.
         Dim agua, piedra, arena As Integer
@@ -417,6 +397,35 @@ Public Class PantallaPrincipal
         ' Selecting a pattern repaints PicturePattern for player 0.
         Me.ComboPatterns.SelectedIndex = 0
 
+    End Sub
+
+    ''' <summary>
+    ''' Takes each tile's address and acre background from the acre grid, at start and after a map
+    ''' is loaded.
+    ''' </summary>
+    Private Sub cargarPunteros()
+        Dim addr As Integer = 0
+
+        ' The acre grid in the save is 6 by 6 bytes starting at 49968. Only the inner 4 by 4 is
+        ' drawn, hence the +1 on both axes: acre (0, 0) reads byte 49968 + 7.
+        For acreY As Integer = 0 To 3
+            For acreX As Integer = 0 To 3
+                ' The byte chosen from the grid indexes Acres, which picks the background template
+                ' for that acre.
+                Dim currAcre As String = Acres(TheSave(49968 + (acreY + 1) * 6 + (acreX + 1)))
+                For blockY As Integer = 0 To 15
+                    For blockX As Integer = 0 To 15
+                        ' Tiles are stored acre by acre, 256 tiles of 2 bytes each, acres in row
+                        ' order. Acre (1, 0) therefore starts at 50004 + 512 = 50516, and tile (x,
+                        ' y) inside an acre is at acreStart + (y * 16 + x) * 2.
+                        mapaPunteros(acreX * 16 + blockX, acreY * 16 + blockY).address = 50004 + (addr * 2)
+                        ' The template is read in row order, 16 characters per tile row.
+                        mapaPunteros(acreX * 16 + blockX, acreY * 16 + blockY).background = currAcre((blockY * 16) + blockX)
+                        addr = addr + 1
+                    Next
+                Next
+            Next
+        Next
     End Sub
 
     Private Sub mapa_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles mapa.Paint
@@ -687,6 +696,33 @@ Public Class PantallaPrincipal
     End Sub
 
     ''' <summary>
+    ''' Puts a map written by SaveMap_Click back into the save: the tile area, then the acre grid.
+    ''' </summary>
+    Private Sub LoadMap_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim archivoMapa As String
+
+        archivoMapa = abrirArchivo("ACWW Maps (*.acwwmap)|*.acwwmap")
+
+        If Not archivoMapa.Equals("") Then
+            Dim fic As System.IO.FileStream
+            fic = New IO.FileInfo(archivoMapa).OpenRead
+
+            If fic.Length <> 8228 Then
+                MessageBox.Show("Incorrect file.")
+                fic.Close()
+                Exit Sub
+            End If
+
+            fic.Read(TheSave, 50004, 8192)
+            fic.Read(TheSave, 49968, 36)
+            fic.Close()
+
+            cargarPunteros()
+            mapa.Refresh()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' The delete and friends buttons are usable only when the selected slot holds a neighbour.
     ''' </summary>
     Private Sub UpdateAnimal(ByVal sender As Object, ByVal e As EventArgs) Handles ComboNeighbor.SelectedIndexChanged
@@ -740,6 +776,9 @@ Public Class PantallaPrincipal
             ' Only the combo text changes here. The name in the save is gone once the marker byte
             ' is 0xFF.
             ComboNeighbor.Items(vecino) = "<empty>"
+            ' Replacing the item does not raise SelectedIndexChanged under Mono, so the buttons are
+            ' updated here for the now empty slot.
+            UpdateAnimal(sender, e)
         End If
     End Sub
 
@@ -908,6 +947,14 @@ Public Class PantallaPrincipal
     End Function
 
     ''' <summary>
+    ''' Turns the tile at map position (x, y) into the empty tile 0xF1/0xFF.
+    ''' </summary>
+    Private Sub borrarCasa(ByVal x As Byte, ByVal y As Byte)
+        TheSave(mapaPunteros(x, y).address + 1) = &HFF
+        TheSave(mapaPunteros(x, y).address) = &HF1
+    End Sub
+
+    ''' <summary>
     ''' A slot counts as filled unless its marker byte at 37012 + 1792 * n + 115 is 0xFF. A block of
     ''' all zeros still reads as filled.
     ''' </summary>
@@ -969,10 +1016,11 @@ Public Class PantallaPrincipal
         If Fiks Then
             ' Subtracting from 0x10000 gives the word that completes the total. If the other words
             ' sum to 0x1234, the stored word is 0xEDCC, and 0x1234 + 0xEDCC = 0x10000, whose low
-            ' 16 bits are zero.
+            ' 16 bits are zero. The text is always four hex digits of the low 16 bits, so a word
+            ' below 0x1000 keeps its leading zeros and 0x10000 is stored as 0x0000.
             check = (&H10000 - check)
 
-            hexStr = Hex(check)
+            hexStr = Hex(check And &HFFFF).PadLeft(4, "0"c)
 
             ' The high byte goes to offset + length - 3 and the low byte to offset + length - 4,
             ' the same byte order the summing loop reads.
