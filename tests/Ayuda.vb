@@ -84,7 +84,8 @@ Module Ayuda
     End Sub
 
     ''' <summary>
-    ''' Answers the next message box with the button whose text is boton, and keeps what it said.
+    ''' Answers the next message box with the button whose text is boton, and keeps its caption and
+    ''' text (Mono's message box draws the text itself and holds it in msgbox_text).
     ''' </summary>
     Public Function ResponderMensaje(ByVal boton As String) As Func(Of String)
         Dim dicho As String = Nothing
