@@ -6,25 +6,26 @@ Public Class Reglas
     <Fact>
     Public Sub CadaBloqueSumaCeroConUnaPalabraMenorQue1000()
         Dim b() As Byte = NuevaPartida()
-        Dim suma As Integer = 0
-        For i As Integer = 0 To 90079 Step 2
-            suma = (suma + Palabra(b, i)) And &HFFFF
-        Next
-        Dim resto As Integer = (&HF100 - suma) And &HFFFF
+        Dim resto As Integer = (&HF100 - Suma(b, 0)) And &HFFFF
         b(60000) = CByte(resto And &HFF)
         b(60001) = CByte(resto >> 8)
         Dim ruta As String = Escribir(b)
         Using form As PantallaPrincipal = Abrir(ruta)
             b = Guardar(form, ruta)
         End Using
-        For Each bloque As Integer In {0, 90080}
-            suma = 0
-            For i As Integer = bloque To bloque + 90079 Step 2
-                suma = (suma + Palabra(b, i)) And &HFFFF
-            Next
-            Assert.Equal(0, suma)
-        Next
+        Assert.Equal({0, 0}, {Suma(b, 0), Suma(b, 90080)})
     End Sub
+
+    ''' <summary>
+    ''' The 16-bit sum of the little-endian words of the 90080-byte block at desde.
+    ''' </summary>
+    Private Function Suma(ByVal b() As Byte, ByVal desde As Integer) As Integer
+        Dim total As Integer = 0
+        For i As Integer = desde To desde + 90079 Step 2
+            total = (total + Palabra(b, i)) And &HFFFF
+        Next
+        Return total
+    End Function
 
     <Fact>
     Public Sub AlAbrirSeReescribenAlgunasCasillas()
