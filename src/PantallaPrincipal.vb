@@ -444,18 +444,19 @@ Public Class PantallaPrincipal
                 If bg <> " " Then
                     Dim temp As SolidBrush = New SolidBrush(Color.White)
                     If bg = "W" Then
-                        temp = New SolidBrush(Color.FromArgb(&H29, &H29, 131))
+                        temp.Color = Color.FromArgb(&H29, &H29, 131)
                     ElseIf bg = "S" Then
-                        temp = New SolidBrush(Color.FromArgb(&H31, &H31, &HD1))
+                        temp.Color = Color.FromArgb(&H31, &H31, &HD1)
                     ElseIf bg = "P" Then
-                        temp = New SolidBrush(Color.FromArgb(&H98, &H98, &H98))
+                        temp.Color = Color.FromArgb(&H98, &H98, &H98)
                     ElseIf bg = "B" Then
-                        temp = New SolidBrush(Color.FromArgb(139, 105, 63))
+                        temp.Color = Color.FromArgb(139, 105, 63)
                     ElseIf bg = "H" Then
-                        temp = New SolidBrush(Color.FromArgb(&H80, &H50, &H50))
+                        temp.Color = Color.FromArgb(&H80, &H50, &H50)
                     End If
 
                     Graphic.FillRectangle(temp, New Rectangle(x * 7, y * 7, 7, 7))
+                    temp.Dispose()
                 End If
 
 
@@ -473,28 +474,28 @@ Public Class PantallaPrincipal
                 If b1 = &HFF And b2 = &HF1 Then
                 ElseIf b1 = &H0 Then
                     If (b2 >= 0 And b2 <= 28) Then
-                        colorm = New SolidBrush(Color.FromArgb(&HFF, &H6E, &HC7))
+                        colorm.Color = Color.FromArgb(&HFF, &H6E, &HC7)
                     ElseIf b2 = 32 Then
-                        colorm = New SolidBrush(Color.FromArgb(0, &H80, 0))
+                        colorm.Color = Color.FromArgb(0, &H80, 0)
                     ElseIf b2 >= 37 And b2 <= 109 Or b2 >= 199 And b2 <= 211 Then
-                        colorm = New SolidBrush(Color.FromArgb(0, 255, 0))
+                        colorm.Color = Color.FromArgb(0, 255, 0)
                     ElseIf b2 >= 138 And b2 <= 165 Then
-                        colorm = New SolidBrush(Color.FromArgb(220, 76, 164))
+                        colorm.Color = Color.FromArgb(220, 76, 164)
                     ElseIf b2 >= 167 And b2 <= 198 Then
                         ' 167..198 are the 32 pattern tiles, 0xA7 + player * 8 + pattern, as
                         ' placed by mapa_MouseClick.
-                        colorm = New SolidBrush(Color.FromArgb(0, 255, 255))
+                        colorm.Color = Color.FromArgb(0, 255, 255)
                     ElseIf b2 >= 227 And b2 <= 251 Then
-                        colorm = New SolidBrush(Color.FromArgb(0, 0, 0))
+                        colorm.Color = Color.FromArgb(0, 0, 0)
                     End If
                 ElseIf b1 = &HF0 And b2 = &H30 Then
-                    colorm = New SolidBrush(Color.FromArgb(&HC0, &H50, &H50))
+                    colorm.Color = Color.FromArgb(&HC0, &H50, &H50)
                     grande = 1
                 ElseIf b1 = &H50 Then
-                    colorm = New SolidBrush(Color.FromArgb(&H80, &H50, &H50))
+                    colorm.Color = Color.FromArgb(&H80, &H50, &H50)
                     grande = 1
                 Else
-                    colorm = New SolidBrush(Color.FromArgb(255, 255, 0))
+                    colorm.Color = Color.FromArgb(255, 255, 0)
                 End If
 
                 ' White means no rule matched, including zero-high-byte values outside the listed
@@ -502,6 +503,7 @@ Public Class PantallaPrincipal
                 If Not colorm.Color.Equals(Color.FromArgb(255, 255, 255)) Then
                     Graphic.FillRectangle(colorm, New Rectangle(x * 7, y * 7, 6 + grande, 6 + grande))
                 End If
+                colorm.Dispose()
 
             Next
 
@@ -862,6 +864,8 @@ Public Class PantallaPrincipal
                 ' the size of PicturePattern.
                 g.FillRectangle(c1, New Rectangle(2 + x * 4, y * 2, 2, 2))
                 g.FillRectangle(c2, New Rectangle(x * 4, y * 2, 2, 2))
+                c1.Dispose()
+                c2.Dispose()
 
             Next
         Next
