@@ -752,11 +752,11 @@ Public Class PantallaPrincipal
             vecino = ComboNeighbor.SelectedIndex
 
             ' Each neighbour owns a 1792-byte block. Neighbour 2 starts at 35388 + 3584 = 38972.
-            Dim baseValue2 As Long = 35388 + 1792 * vecino
+            Dim baseVecino As Long = 35388 + 1792 * vecino
             Dim plus As Long = 0
             ' Zeroes the whole block before the marker bytes below are set.
             While plus <= 1792 - 1
-                TheSave(baseValue2 + plus) = 0
+                TheSave(baseVecino + plus) = 0
                 plus = plus + &H1
             End While
             ' 37012 - 35388 = 1624, so this byte is block offset 1624 + 115 = 1739, inside the
@@ -766,8 +766,8 @@ Public Class PantallaPrincipal
 
             ' Offsets 1768 and 1769 are also inside the zeroed block, so they too must be set
             ' after the loop.
-            TheSave(baseValue2 + 536 + 1232) = &HFF
-            TheSave(baseValue2 + 536 + 1233) = &HFF
+            TheSave(baseVecino + 536 + 1232) = &HFF
+            TheSave(baseVecino + 536 + 1233) = &HFF
 
             ' The house tile has high byte 0x50 and a low byte equal to the neighbour number
             ' counted from 1, so neighbour 0 is 0x50/0x01.
@@ -792,18 +792,18 @@ Public Class PantallaPrincipal
         Dim vecino As Integer
         vecino = ComboNeighbor.SelectedIndex
 
-        Dim baseValue2 As Integer = 35388 + 1792 * vecino
+        Dim baseVecino As Integer = 35388 + 1792 * vecino
         Dim str As String = "knows: "
         Dim i As Integer = 0
         While i <= 7
-            If Not getString(baseValue2 + 12 + 104 * i, 8).Equals("") Then
-                str = str & getString(baseValue2 + 12 + 104 * i, 8) & " from " & getString(baseValue2 + 2 + 104 * i, 8)
+            If Not getString(baseVecino + 12 + 104 * i, 8).Equals("") Then
+                str = str & getString(baseVecino + 12 + 104 * i, 8) & " from " & getString(baseVecino + 2 + 104 * i, 8)
                 ' The text at offset 74 is shown only when it differs from the one at offset 2.
-                If Not getString(baseValue2 + 74 + 104 * i, 8).Equals(getString(baseValue2 + 2 + 104 * i, 8)) Then
-                    str = str & "/" & getString(baseValue2 + 74 + 104 * i, 8)
+                If Not getString(baseVecino + 74 + 104 * i, 8).Equals(getString(baseVecino + 2 + 104 * i, 8)) Then
+                    str = str & "/" & getString(baseVecino + 74 + 104 * i, 8)
                 End If
                 ' The friendship value is the raw byte at offset 84 of the record.
-                str = str & " (friendship: " & TheSave(baseValue2 + 84 + 104 * i) & ")"
+                str = str & " (friendship: " & TheSave(baseVecino + 84 + 104 * i) & ")"
                 str = str & vbNewLine
             End If
 
