@@ -987,11 +987,11 @@ Public Class PantallaPrincipal
     End Function
 
     ''' <summary>
-    ''' Returns the 16-bit sum of the little-endian words in [offset, offset + length). With Fiks
+    ''' Returns the 16-bit sum of the little-endian words in [offset, offset + length). With fixSum
     ''' set, it first stores a word at offset + length - 4 that brings the sum to zero modulo 65536,
     ''' and then returns the recomputed sum.
     ''' </summary>
-    Private Function CalcChecksum(ByVal offset As Long, ByVal length As Long, ByVal Fiks As Boolean) As String
+    Private Function CalcChecksum(ByVal offset As Long, ByVal length As Long, ByVal fixSum As Boolean) As String
         Dim check As Long
         Dim probar As Long
         Dim temp As Long
@@ -1005,7 +1005,7 @@ Public Class PantallaPrincipal
         While probar <= (offset + length - 1)
             ' When fixing, the checksum word's own slot is left out of the sum, so stale bytes
             ' there do not affect the new value.
-            If probar <> (offset + length - 4) Or Not Fiks Then
+            If probar <> (offset + length - 4) Or Not fixSum Then
                 temp = TheSave(probar + 1)
                 ' Each word is little-endian: the byte at probar + 1 is the high byte.
                 check = check + temp * &H100 + TheSave(probar)
@@ -1017,7 +1017,7 @@ Public Class PantallaPrincipal
             probar = probar + 2
         End While
 
-        If Fiks Then
+        If fixSum Then
             ' Subtracting from 0x10000 gives the word that completes the total. If the other words
             ' sum to 0x1234, the stored word is 0xEDCC, and 0x1234 + 0xEDCC = 0x10000, whose low
             ' 16 bits are zero. The text is always four hex digits of the low 16 bits, so a word
