@@ -516,12 +516,9 @@ Public Class PantallaPrincipal
     ''' tile selects that player and pattern in the combos.
     ''' </summary>
     Private Sub mapa_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles mapa.MouseClick
-        Dim posIni As Point
         Dim pos As Point
-        ' Int floors the division, so pixel 0..6 is tile 0. The +1 here and the -1 below cancel
-        ' out.
-        posIni = New Point(1 + Int(e.X / 7), 1 + Int(e.Y / 7))
-        pos = New Point(posIni.X - 1, posIni.Y - 1)
+        ' Int floors the division, so pixel 0..6 is tile 0.
+        pos = New Point(Int(e.X / 7), Int(e.Y / 7))
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Dim res As Integer = (TheSave(mapaPunteros(pos.X, pos.Y).address) - &HA7)
@@ -942,8 +939,7 @@ Public Class PantallaPrincipal
         For y As Integer = 0 To 63
             For x As Integer = 0 To 63
                 If TheSave(mapaPunteros(x, y).address) = b2 And TheSave(mapaPunteros(x, y).address + 1) = b1 Then
-                    Dim pos As Point = New Point(x, y)
-                    Return pos
+                    Return New Point(x, y)
                 End If
             Next
         Next
@@ -963,9 +959,7 @@ Public Class PantallaPrincipal
     ''' all zeros still reads as filled.
     ''' </summary>
     Private Function ExisteVecino(ByVal n As Integer) As Boolean
-        Dim res As Boolean
-        res = TheSave(37012 + 1792 * n + 115) <> &HFF
-        Return res
+        Return TheSave(37012 + 1792 * n + 115) <> &HFF
     End Function
 
     ''' <summary>
@@ -994,7 +988,6 @@ Public Class PantallaPrincipal
     Private Function CalcChecksum(ByVal offset As Long, ByVal length As Long, ByVal fixSum As Boolean) As String
         Dim check As Long
         Dim probar As Long
-        Dim temp As Long
         Dim hexStr As String
 
         check = 0
@@ -1006,9 +999,8 @@ Public Class PantallaPrincipal
             ' When fixing, the checksum word's own slot is left out of the sum, so stale bytes
             ' there do not affect the new value.
             If probar <> (offset + length - 4) Or Not fixSum Then
-                temp = TheSave(probar + 1)
                 ' Each word is little-endian: the byte at probar + 1 is the high byte.
-                check = check + temp * &H100 + TheSave(probar)
+                check = check + TheSave(probar + 1) * &H100 + TheSave(probar)
                 ' Before the add the sum is at most 0xFFFF and each word is at most 0xFFFF, so the
                 ' sum never exceeds 0x1FFFE. The mask clears bit 16, which keeps the running sum
                 ' as a 16-bit value.
