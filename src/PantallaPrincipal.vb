@@ -985,7 +985,7 @@ Public Class PantallaPrincipal
     ''' set, it first stores a word at offset + length - 4 that brings the sum to zero modulo 65536,
     ''' and then returns the recomputed sum.
     ''' </summary>
-    Private Function CalcChecksum(ByVal offset As Long, ByVal length As Long, ByVal fixSum As Boolean) As String
+    Private Function CalcChecksum(ByVal offset As Long, ByVal length As Long, ByVal fixSum As Boolean) As Long
         Dim check As Long
         Dim probar As Long
         Dim hexStr As String
